@@ -53,12 +53,13 @@ Public Class TooLBoxButton
         If Me.ClientRectangle.Width > 0 And Me.ClientRectangle.Height > 0 Then
             ' Parent must be set when painting. The parent's client area, shifted by -Left and
             ' -Top, makes this gradient line up with the parent's, e.g. Left=10, Top=5 gives
-            ' origin (-10,-5).
+            ' origin (-10,-5). The buffer covers only the area being painted, so its Graphics keeps
+            ' the button's own coordinates.
             Dim Bounds As Rectangle = Parent.ClientRectangle
             Dim clip As Rectangle = New Rectangle(0 - Left, 0 - Top, Bounds.Width, Bounds.Height)
             Dim currentBC As BufferedGraphicsContext = BufferedGraphicsManager.Current
             '充当缓冲区  
-            Dim myBuffer As BufferedGraphics = currentBC.Allocate(e.Graphics, clip)
+            Dim myBuffer As BufferedGraphics = currentBC.Allocate(e.Graphics, e.ClipRectangle)
             Dim picgraph As Graphics = myBuffer.Graphics
             Dim brush As LinearGradientBrush = New LinearGradientBrush(clip, Color.FromArgb(255, 255, 255), Color.FromArgb(200, 255, 255), LinearGradientMode.Vertical)
             picgraph.FillRectangle(brush, clip)

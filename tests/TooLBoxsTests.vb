@@ -2,7 +2,7 @@ Public Class TooLBoxsTests
 
     Private Shared ReadOnly Edge As Color = Color.FromArgb(&HC0, &HAE, &HA2)
 
-    Private Shared Function Render(c As Control) As Bitmap
+    Friend Shared Function Render(c As Control) As Bitmap
         Dim bmp As New Bitmap(c.Width, c.Height)
         c.DrawToBitmap(bmp, New Rectangle(0, 0, c.Width, c.Height))
         Return bmp
