@@ -63,6 +63,7 @@ Public Class TooLBoxButton
             Dim picgraph As Graphics = myBuffer.Graphics
             Dim brush As LinearGradientBrush = New LinearGradientBrush(clip, Color.FromArgb(255, 255, 255), Color.FromArgb(200, 255, 255), LinearGradientMode.Vertical)
             picgraph.FillRectangle(brush, clip)
+            brush.Dispose()
             If Type > 0 Then
                 DrawBox(picgraph)
             End If
@@ -129,7 +130,12 @@ Public Class TooLBoxButton
         ' 0, 1 and 2 map to StringAlignment Near, Center and Far.
         sf.Alignment = w
         sf.LineAlignment = h
-        g.DrawString(Me.Text, New System.Drawing.Font("宋体", 9), New SolidBrush(Me.ForeColor), x, y, sf)
+        Dim myFont As New System.Drawing.Font("宋体", 9)
+        Dim myBrush As New SolidBrush(Me.ForeColor)
+        g.DrawString(Me.Text, myFont, myBrush, x, y, sf)
+        myFont.Dispose()
+        myBrush.Dispose()
+        sf.Dispose()
     End Sub
 
     '绘制框图

@@ -69,6 +69,7 @@ Public Class TooLBoxs
             If e.ClipRectangle.Width > 0 And e.ClipRectangle.Height > 0 Then
                 Dim brush As LinearGradientBrush = New LinearGradientBrush(e.ClipRectangle, Color.FromArgb(255, 255, 255), Color.FromArgb(200, 255, 255), LinearGradientMode.Vertical)
                 picgraph.FillRectangle(brush, e.ClipRectangle)
+                brush.Dispose()
             End If
 
             ' A null list leaves only the background. Frames run left to right from x=6 with a 4
@@ -120,8 +121,11 @@ Public Class TooLBoxs
         Dim sf = New StringFormat()
         sf.Alignment = StringAlignment.Center
         ' The caption is centered on X + W / 2, e.g. X=6, W=60 gives 36.
-        g.DrawString(Txt, New Font("宋体", 9), Brushes.Blue, X + W / 2, Me.Height - 19, sf)
+        Dim myFont As New Font("宋体", 9)
+        g.DrawString(Txt, myFont, Brushes.Blue, X + W / 2, Me.Height - 19, sf)
 
+        myFont.Dispose()
+        sf.Dispose()
         p.Dispose()
         myBrush.Dispose()
     End Sub
