@@ -6,7 +6,7 @@ Public Class TooLBoxButton
     ''' <summary>
     ''' 0 idle, 1 hover, 2 pressed. Only 1 and 2 draw the frame.
     ''' </summary>
-    Private Type As Integer = 0
+    Private MouseState As Integer = 0
     Private new布局 As 布局
     Public Shades As Integer() = {&HFF, &HFB, &HED, &HFF, &HEC, &HB5}
 
@@ -23,29 +23,29 @@ Public Class TooLBoxButton
 
     Protected Overrides Sub OnMouseEnter(e As EventArgs)
         MyBase.OnMouseEnter(e)
-        Type = 1
+        MouseState = 1
     End Sub
 
     Protected Overrides Sub OnMouseLeave(e As EventArgs)
         MyBase.OnMouseLeave(e)
-        Type = 0
+        MouseState = 0
     End Sub
 
     Protected Overrides Sub OnMouseDown(mevent As MouseEventArgs)
         MyBase.OnMouseDown(mevent)
-        Type = 2
+        MouseState = 2
     End Sub
 
     Protected Overrides Sub OnMouseUp(mevent As MouseEventArgs)
         MyBase.OnMouseUp(mevent)
         ' Releasing the mouse goes back to hover, since the pointer is still over the button.
-        Type = 1
+        MouseState = 1
 
     End Sub
 
     Protected Overrides Sub OnLostFocus(e As EventArgs)
         MyBase.OnLostFocus(e)
-        Type = 0
+        MouseState = 0
     End Sub
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
@@ -64,7 +64,7 @@ Public Class TooLBoxButton
             Dim brush As LinearGradientBrush = New LinearGradientBrush(clip, Color.FromArgb(255, 255, 255), Color.FromArgb(200, 255, 255), LinearGradientMode.Vertical)
             picgraph.FillRectangle(brush, clip)
             brush.Dispose()
-            If Type > 0 Then
+            If MouseState > 0 Then
                 DrawBox(picgraph)
             End If
             If Not Me.Image Is Nothing Then    '有图片的时候
@@ -141,7 +141,7 @@ Public Class TooLBoxButton
     '绘制框图
     Public Sub DrawBox(g As Graphics)
         Dim Bc As Color() = {Color.FromArgb(&HFF, &HF0, &H42), Color.FromArgb(&HFF, &HF0, &H0)}
-        If Type = 1 Then
+        If MouseState = 1 Then
             Bc = {Color.FromArgb(&HFF, &HF0, &HD2), Color.FromArgb(&HFF, &HF0, &H78)}
         End If
 
