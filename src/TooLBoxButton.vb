@@ -81,12 +81,12 @@ Public Class TooLBoxButton
                         If iw < Me.Width Then clip2.X = (Me.Width - iw) / 2
                         If ih < Me.Height / 2 Then clip2.Y = (Me.Height / 2 - ih) / 2
 
-                        DrawString(picgraph, Me.Width / 2, Me.Height / 4 * 3, 1, 1)
+                        DrawString(picgraph, Me.Width / 2, Me.Height / 4 * 3, StringAlignment.Center, StringAlignment.Center)
                     Case 布局.文字在上
                         clip2 = New Rectangle(0, Me.Height / 2, Me.Width, Me.Height / 2)
                         If iw < Me.Width Then clip2.X = (Me.Width - iw) / 2
                         If ih < Me.Height / 2 Then clip2.Y = (Me.Height / 2 * 3 - ih) / 2
-                        DrawString(picgraph, Me.Width / 2, Me.Height / 4, 1, 1)
+                        DrawString(picgraph, Me.Width / 2, Me.Height / 4, StringAlignment.Center, StringAlignment.Center)
                     Case 布局.图片
                         If iw < Me.Width Then clip2.X = (Me.Width - iw) / 2
                         If ih < Me.Height Then clip2.Y = (Me.Height - ih) / 2
@@ -100,13 +100,13 @@ Public Class TooLBoxButton
                             w = Me.Image.Width + clip2.X
                         End If
                         If ih < Me.Height Then clip2.Y = (Me.Height - ih) / 2
-                        DrawString(picgraph, w, Me.Height / 2, 0, 1)
+                        DrawString(picgraph, w, Me.Height / 2, StringAlignment.Near, StringAlignment.Center)
                     Case 布局.文字在左
                         clip2 = New Rectangle(Me.Width / 2, 0, Me.Width / 2, Me.Height)
                         If iw < Me.Width / 2 Then clip2.X = (Me.Width / 2 * 3 - iw) / 2
                         If ih < Me.Height Then clip2.Y = (Me.Height - ih) / 2
                         ' Far alignment ends the text at the image's left edge.
-                        DrawString(picgraph, clip2.X, Me.Height / 2, 2, 1)
+                        DrawString(picgraph, clip2.X, Me.Height / 2, StringAlignment.Far, StringAlignment.Center)
                 End Select
                 ' An image not smaller than its area keeps the area's size, so DrawImage scales it
                 ' to fit.
@@ -115,7 +115,7 @@ Public Class TooLBoxButton
 
                 picgraph.DrawImage(Me.Image, clip2)
             Else
-                DrawString(picgraph, Me.Width / 2, Me.Height / 2, 1, 1)
+                DrawString(picgraph, Me.Width / 2, Me.Height / 2, StringAlignment.Center, StringAlignment.Center)
             End If
 
             myBuffer.Render(e.Graphics)
@@ -125,11 +125,11 @@ Public Class TooLBoxButton
     End Sub
 
     '绘制标题文字
-    Public Sub DrawString(g As Graphics, x As Integer, y As Integer, Optional w As Integer = 0, Optional h As Integer = 0)
+    Public Sub DrawString(g As Graphics, x As Integer, y As Integer, Optional alignment As Integer = StringAlignment.Near, Optional lineAlignment As Integer = StringAlignment.Near)
         Dim sf = New StringFormat
-        ' 0, 1 and 2 map to StringAlignment Near, Center and Far.
-        sf.Alignment = w
-        sf.LineAlignment = h
+        ' The alignments take StringAlignment values.
+        sf.Alignment = alignment
+        sf.LineAlignment = lineAlignment
         Dim myFont As New System.Drawing.Font("宋体", 9)
         Dim myBrush As New SolidBrush(Me.ForeColor)
         g.DrawString(Me.Text, myFont, myBrush, x, y, sf)
