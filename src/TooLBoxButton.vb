@@ -55,8 +55,8 @@ Public Class TooLBoxButton
             ' -Top, makes this gradient line up with the parent's, e.g. Left=10, Top=5 gives
             ' origin (-10,-5). The buffer covers only the area being painted, so its Graphics keeps
             ' the button's own coordinates.
-            Dim Bounds As Rectangle = Parent.ClientRectangle
-            Dim clip As Rectangle = New Rectangle(0 - Left, 0 - Top, Bounds.Width, Bounds.Height)
+            Dim parentArea As Rectangle = Parent.ClientRectangle
+            Dim clip As Rectangle = New Rectangle(-Left, -Top, parentArea.Width, parentArea.Height)
             Dim currentBC As BufferedGraphicsContext = BufferedGraphicsManager.Current
             '充当缓冲区  
             Dim myBuffer As BufferedGraphics = currentBC.Allocate(e.Graphics, e.ClipRectangle)
