@@ -61,7 +61,6 @@ Public Class TooLBoxs
         MyBase.OnPaint(e)
 
         If Me.ClientRectangle.Width > 0 And Me.ClientRectangle.Height > 0 Then
-            Dim Bounds As Rectangle = New Rectangle(3, 3, Me.Width - 5, Me.Height - 2)
             Dim currentBC As BufferedGraphicsContext = BufferedGraphicsManager.Current
             '充当缓冲区  
             Dim myBuffer As BufferedGraphics = currentBC.Allocate(e.Graphics, e.ClipRectangle)
